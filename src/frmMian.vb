@@ -61,7 +61,7 @@ Public Class frmMian
                 If sFC.ToUpper.Contains("2019_MAPPING_CEX") Then Continue For
                 ' The entry is the folder name without ".gdb"; the table path is rebuilt from it
                 ' by appending ".gdb\BlockGroups_bg".
-                If sFC.ToUpper.Contains("BLOCKGROUPS_BG") Then cbxGDB.Items.Add(RemoveLastPhrase(sDirs(i), "\").Replace(".gdb", "").Replace(".GDB", ""))
+                If sFC.ToUpper.Contains("BLOCKGROUPS_BG") Then cbxGDB.Items.Add(Get_FileName(sDirs(i)).Replace(".gdb", "").Replace(".GDB", ""))
             End If
         Next
     End Sub
@@ -228,6 +228,54 @@ NoLayerProperties:
             tbGDBFolder.Text = FolderDlg.SelectedPath
         End If
         EnableCreateButton(sender)
+    End Sub
+
+    Private Sub btnCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim pWSF As ESRI.ArcGIS.Geodatabase.IWorkspaceFactory
+        Dim pWS As ESRI.ArcGIS.Geodatabase.IWorkspace
+        Dim pTable As ESRI.ArcGIS.Geodatabase.ITable
+        Dim pField As ESRI.ArcGIS.Geodatabase.IField
+        Dim sFGDB As String = AddBackslash(tbGDBFolder.Text) & tbGDBName.Text & ".gdb"
+        Dim sTables As New List(Of String)
+        Dim sVar, sStub, sGDB, sType As String
+        Dim i As Integer
+
+        CreateFGDB(sFGDB)
+        lblProgress.Text = ""
+        ProgressBar.Maximum = lbxSelected.Items.Count
+        ProgressBar.Value = 0
+        ProgressBar.Visible = True
+        For i = 0 To lbxSelected.Items.Count - 1
+            ' Entries read "Description \ Stub \ GDB"; the description is what is left.
+            sVar = lbxSelected.Items(i).ToString
+            sGDB = RemoveLastPhrase(sVar, "\").Trim
+            sStub = RemoveLastPhrase(sVar, "\").Trim
+
+            ' One table per source GDB, named after it, made when its first variable comes.
+            If Not sTables.Contains(sGDB) Then
+                CreateTable(sFGDB, sGDB)
+                sTables.Add(sGDB)
+            End If
+
+            ' The field takes the type and length it has in the source GDB's BlockGroups_bg table.
+            OpenFGDBTable(AddBackslash(sDemoPath) & sGDB & ".gdb\BlockGroups_bg", pWSF, pWS, pTable, True)
+            pField = pTable.Fields.Field(pTable.Fields.FindField(sStub))
+            Select Case pField.Type
+                Case ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeString : sType = "TEXT"
+                Case ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeInteger : sType = "LONG"
+                Case ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeSmallInteger : sType = "SHORT"
+                Case ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeSingle : sType = "FLOAT"
+                Case ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeDate : sType = "DATE"
+                Case Else : sType = "DOUBLE"
+            End Select
+            AddField(AddBackslash(sFGDB) & sGDB, sStub, sType, pField.Length, sVar.Trim)
+            CloseFGDBTable(pWSF, pWS, pTable)
+
+            ProgressBar.Value = i + 1
+            Do_Events()
+        Next
+        ProgressBar.Visible = False
+        lblProgress.Text = "Created " & sFGDB
     End Sub
 
     Private Sub EnableCreateButton(ByVal sender As System.Object)

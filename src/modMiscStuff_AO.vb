@@ -128,9 +128,9 @@ Module modMiscStuff_AO
     Public Sub CloseFGDBTable(ByRef pWSF As IWorkspaceFactory, ByRef pWS As IWorkspace, ByRef pST As ITable)
         Try
             ' The table is released before its workspace factory and workspace.
-            Marshal.ReleaseComObject(pST)
-            Marshal.ReleaseComObject(pWSF)
-            Marshal.ReleaseComObject(pWS)
+            If Marshal.IsComObject(pST) Then Marshal.ReleaseComObject(pST)
+            If Marshal.IsComObject(pWSF) Then Marshal.ReleaseComObject(pWSF)
+            If Marshal.IsComObject(pWS) Then Marshal.ReleaseComObject(pWS)
         Catch ex As Exception
             Throw New Exception("CloseFGDBTable.Marshaling Failed" & vbNewLine & vbNewLine & ex.Message.ToString)
         End Try
