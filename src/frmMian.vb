@@ -367,6 +367,7 @@ NoLayerProperties:
             Next
             If lbxVars.Items.Count = 0 Then
                 MsgBox("String """ & tbSearch.Text & """ was not found.", vbExclamation, "Not Found")
+                tbSearch.Text = ""
             End If
         End If
     End Sub

@@ -19,7 +19,7 @@ Module Driver
         Dim sSeen As New List(Of String)
         Using pTimer As New Timer With {.Interval = 100}
             AddHandler pTimer.Tick, Sub()
-                                        For Each pBox As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                        For Each pBox As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray
                                             Dim pText As FieldInfo = pBox.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                             sSeen.Add(pBox.Text & ": " & If(pText Is Nothing, "", pText.GetValue(pBox)))
                                             Dim pButton As Control = FindButton(pBox, sButton)
