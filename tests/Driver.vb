@@ -94,8 +94,10 @@ Public Class InstalledData
 
     ' Chooses the data set in cbxDataset, then the geodatabase whose name starts with sGDB.
     Public Sub Choose(Optional ByVal sGDB As String = Nothing)
-        pForm.cbxDataset.Items.Add("TestData_2020")
-        pForm.cbxDataset.SelectedIndex = 0
+        If pForm.cbxDataset.Items.Count = 0 Then
+            pForm.cbxDataset.Items.Add("TestData_2020")
+            pForm.cbxDataset.SelectedIndex = 0
+        End If
         If sGDB IsNot Nothing Then pForm.cbxGDB.SelectedIndex = pForm.cbxGDB.FindString(sGDB)
     End Sub
 
