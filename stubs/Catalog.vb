@@ -22,22 +22,30 @@ Namespace ESRI.ArcGIS.Catalog
     End Class
 
     Friend Class GxObjects
-        Implements IEnumGxObject, IGxObject
-        Private ReadOnly sNames() As String
-        Private iPos As Integer = -1
+        Implements IEnumGxObject
+        Private ReadOnly pNames As Queue(Of String)
 
         Friend Sub New(ByVal sFullNames() As String)
-            sNames = sFullNames
+            pNames = New Queue(Of String)(sFullNames)
         End Sub
 
         Public Function [Next]() As IGxObject Implements IEnumGxObject.Next
-            If iPos + 1 >= sNames.Length Then Return Nothing
-            Return New GxObjects(sNames) With {.iPos = iPos + 1}
+            If pNames.Count = 0 Then Return Nothing
+            Return New GxObject(pNames.Dequeue)
         End Function
+    End Class
+
+    Friend Class GxObject
+        Implements IGxObject
+        Private ReadOnly sName As String
+
+        Friend Sub New(ByVal sFullName As String)
+            sName = sFullName
+        End Sub
 
         Public ReadOnly Property FullName As String Implements IGxObject.FullName
             Get
-                Return sNames(iPos)
+                Return sName
             End Get
         End Property
     End Class

@@ -1,37 +1,31 @@
 Public Class ChoosingTests
-    Implements IDisposable
-    Private ReadOnly pData As New InstalledData
-    Private ReadOnly pForm As BulkDE.frmMian = pData.pForm
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        pData.Dispose()
-    End Sub
+    Inherits InstalledData
 
     ' From the first DemographyDataDir naming "Demographic Data": the geodatabases with BlockGroups_bg
     ' (at the top or in DemographicData) and without 2019_MAPPING_CEX, by bare name.
     <Fact>
     Public Sub ChoosingDataSetListsBlockGroupGeodatabases()
-        pData.Choose()
+        Choose()
         Assert.Equal({"Census_Tables_2020", "Plain_Data_2020", "Spending_Facts_2020"}, pForm.cbxGDB.Items.Cast(Of String).OrderBy(Function(s) s))
     End Sub
 
     <Fact>
     Public Sub ChoosingGeodatabaseListsFieldsFromBdsLinkedFileOrAliases()
         ' .bds with described fields; the rest by alias, RG_NAME by its region label.
-        pData.Choose("Census")
+        Choose("Census")
         Assert.Equal({"2020 Total Population \ TOTPOP_CY", "Region Name \ RG_NAME", "Median Age \ MEDAGE_CY", "Census Tract \ TRACT_NAME"}, Items(pForm.lbxVars))
         Assert.True(pForm.tbSearch.Enabled)
         ' .bds whose Summarizations has no children: described by its linkFile.
-        pData.Choose("Spending")
+        Choose("Spending")
         Assert.Equal({"2020 Food at Home Spending \ X1001_X", "Meals Out \ X1002_X"}, Items(pForm.lbxVars))
         ' No .bds: aliases, RG_ABBREV by its region label.
-        pData.Choose("Plain")
+        Choose("Plain")
         Assert.Equal({"Region Abbreviation \ RG_ABBREV", "Household Income \ HHINC_CY"}, Items(pForm.lbxVars))
     End Sub
 
     <Fact>
     Public Sub SearchFiltersAndClearRestores()
-        pData.Choose("Census")
+        Choose("Census")
         pForm.tbSearch.Text = "tOTal"
         Assert.Equal({"2020 Total Population \ TOTPOP_CY"}, Items(pForm.lbxVars))
         Assert.True(pForm.btnClear.Enabled)
@@ -46,7 +40,7 @@ Public Class ChoosingTests
 
     <Fact>
     Public Sub AddingSelectedFieldsSkipsChosenStubsAndStopsAt1000()
-        pData.Choose("Census")
+        Choose("Census")
         pForm.lbxVars.SetSelected(0, True)
         pForm.lbxVars.SetSelected(3, True)
         Press(pForm.btnAddSel)
@@ -103,14 +97,14 @@ Public Class ChoosingTests
 
     <Fact>
     Public Sub CreateIsEnabledOnlyWithVariablesFolderAndName()
-        pData.Choose("Plain")
+        Choose("Plain")
         pForm.lbxVars.SetSelected(0, True)
         Press(pForm.btnAddSel)
         pForm.tbGDBName.Text = "Out"
         Assert.False(pForm.btnCreate.Enabled)
-        pForm.tbGDBFolder.Text = pData.sRoot
+        pForm.tbGDBFolder.Text = sRoot
         Answering(Sub() Press(pForm.Button1), "OK")
-        Assert.Equal(pData.sRoot, pForm.tbGDBFolder.Text)
+        Assert.Equal(sRoot, pForm.tbGDBFolder.Text)
         Assert.True(pForm.btnCreate.Enabled)
         pForm.tbGDBName.Text = ""
         Assert.False(pForm.btnCreate.Enabled)
@@ -124,15 +118,15 @@ Public Class ChoosingTests
     <Fact>
     Public Sub HelpSaysWhenHelpFileIsMissing()
         Const sKey As String = "SOFTWARE\ESRI\BusinessAnalyst\GlobalProperties"
-        Dim sMachineDir As String = Path.Combine(pData.sRoot, "Machine")
+        Dim sMachineDir As String = Path.Combine(sRoot, "Machine")
         Directory.CreateDirectory(sMachineDir)
         Try
-            Registry.CurrentUser.CreateSubKey(sKey).SetValue("InstallDir", pData.sRoot)
-            Assert.Equal({"File not found: Could not locate help file: " & pData.sRoot & "\help\Business_analyst.chm"}, Answering(Sub() Press(pForm.btnHelp)))
-            WriteTable(Path.Combine(pData.sRoot, "help", "Business_analyst.chm"))
+            Registry.CurrentUser.CreateSubKey(sKey).SetValue("InstallDir", sRoot)
+            Assert.Equal({"File not found: Could not locate help file: " & sRoot & "\help\Business_analyst.chm"}, Answering(Sub() Press(pForm.btnHelp)))
+            WriteTable(Path.Combine(sRoot, "help", "Business_analyst.chm"))
             Assert.Empty(Answering(Sub() Press(pForm.btnHelp)))
 
-            Registry.CurrentUser.CreateSubKey(sKey).SetValue("InstallDir", Path.Combine(pData.sRoot, "Gone"))
+            Registry.CurrentUser.CreateSubKey(sKey).SetValue("InstallDir", Path.Combine(sRoot, "Gone"))
             Registry.LocalMachine.CreateSubKey(sKey).SetValue("InstallDir", sMachineDir)
             Assert.Equal({"File not found: Could not locate help file: " & sMachineDir & "\help\Business_analyst.chm"}, Answering(Sub() Press(pForm.btnHelp)))
         Finally

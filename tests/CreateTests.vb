@@ -1,14 +1,8 @@
 Public Class CreateTests
-    Implements IDisposable
-    Private ReadOnly pData As New InstalledData
-    Private ReadOnly pForm As BulkDE.frmMian = pData.pForm
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        pData.Dispose()
-    End Sub
+    Inherits InstalledData
 
     Private Sub Add(ByVal sGDB As String, ByVal iVar As Integer)
-        pData.Choose(sGDB)
+        Choose(sGDB)
         pForm.lbxVars.SetSelected(iVar, True)
         Press(pForm.btnAddSel)
     End Sub
@@ -31,13 +25,13 @@ Public Class CreateTests
         Add("Spending", 1)
         Add("Census", 0)
         Add("Spending", 0)
-        Dim sOut As String = Path.Combine(pData.sRoot, "Out.gdb")
+        Dim sOut As String = Path.Combine(sRoot, "Out.gdb")
         WriteTable(Path.Combine(sOut, "Stale"), "OBJECTID|OBJECTID|OID|4")
-        pForm.tbGDBFolder.Text = pData.sRoot
+        pForm.tbGDBFolder.Text = sRoot
         pForm.tbGDBName.Text = "Out"
         Press(pForm.btnCreate)
 
-        sOut = pData.sRoot & "\Out.gdb"
+        sOut = sRoot & "\Out.gdb"
         Assert.Equal(sOut & "\Census_Tables_2020;" & sOut & "\Spending_Facts_2020", BulkDE.modFindFCs.FindAllFeatureClasses(sOut, False))
         Assert.Equal({"OBJECTID|OBJECTID|OID|4", "TRACT_NAME|Census Tract|String|20", "TOTPOP_CY|2020 Total Population|Double|0"}, FieldsOf(sOut & "\Census_Tables_2020"))
         Assert.Equal({"OBJECTID|OBJECTID|OID|4", "X1002_X|Meals Out|Integer|0", "X1001_X|2020 Food at Home Spending|Double|0"}, FieldsOf(sOut & "\Spending_Facts_2020"))

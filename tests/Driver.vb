@@ -52,11 +52,12 @@ Module Driver
     End Sub
 End Module
 
-' Installed data made for a test: a data set registry key whose DemographyDataDir2 is the first to
-' name a "Demographic Data" folder, holding three block-group geodatabases (one with a .bds that
-' describes its fields, one in a DemographicData feature dataset whose .bds links to
-' masterfields.xml, one with no .bds) beside geodatabases and folders that are not to be listed.
-Public Class InstalledData
+' Installed data made for each test of a class that inherits this, with the form to try it on: a
+' data set registry key whose DemographyDataDir2 is the first to name a "Demographic Data" folder,
+' holding three block-group geodatabases (one with a .bds that describes its fields, one in a
+' DemographicData feature dataset whose .bds links to masterfields.xml, one with no .bds) beside
+' geodatabases and folders that are not to be listed.
+Public MustInherit Class InstalledData
     Implements IDisposable
     Public Const sKey As String = "SOFTWARE\ESRI\BusinessAnalyst\Datasets\TestData_2020"
     Public ReadOnly sRoot As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
