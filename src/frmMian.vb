@@ -18,7 +18,7 @@ Public Class frmMian
         InitAO.InitializeArcObjects(m_pAoInitialize, True)
 
         RK = Registry.CurrentUser.OpenSubKey("SOFTWARE\ESRI\BusinessAnalyst\Datasets")
-        Dim sSubKeys() As String = RK.GetSubKeyNames
+        Dim sSubKeys() As String = If(RK Is Nothing, New String() {}, RK.GetSubKeyNames)
         Dim i As Integer
         For i = 0 To sSubKeys.GetLength(0) - 1
             If sSubKeys(i).ToUpper.Contains("USA_ESRI") Then
@@ -39,10 +39,10 @@ Public Class frmMian
 
         RK = Registry.CurrentUser.OpenSubKey("SOFTWARE\ESRI\BusinessAnalyst\Datasets\" & cbxDataset.Text)
         Dim i As Integer
-        ' DemographyDataDir1 to 9 are read in order; the first containing "Demographic Data" is
-        ' used.
+        ' DemographyDataDir1 to 9 are read in order, a missing one as empty; the first containing
+        ' "Demographic Data" is used, and if none does, no geodatabase is listed.
         For i = 1 To 9
-            sDemoPath = RK.GetValue("DemographyDataDir" & i.ToString)
+            sDemoPath = RK.GetValue("DemographyDataDir" & i.ToString, "")
             If sDemoPath.Contains("Demographic Data") Then
                 sDemoPath = AddBackslash(sDemoPath)
                 Exit For
@@ -51,6 +51,7 @@ Public Class frmMian
 
         'Add contents of the demo path to the combobox
         cbxGDB.Items.Clear()
+        If i > 9 Then Exit Sub
         Dim sDirs() As String = Directory.GetDirectories(sDemoPath)
         Dim sFC As String
         For i = 0 To sDirs.GetLength(0) - 1
@@ -161,8 +162,8 @@ Public Class frmMian
         xml = Nothing
         Exit Sub
 
-' Fallback used when no usable .bds exists. sAvailable stores the alias form even for RG_NAME and
-' RG_ABBREV, so a search shows the alias text rather than the region label shown here.
+' Fallback used when no usable .bds exists. sAvailable stores the text listed, region labels
+' included, so a search shows the same entries.
 NoLayerProperties:
         ReDim sAvailable(0)
         element = -1
@@ -191,7 +192,7 @@ NoLayerProperties:
 
                 element += 1
                 ReDim Preserve sAvailable(element)
-                sAvailable(element) = pTable.Fields.Field(i).AliasName & " \ " & pTable.Fields.Field(i).Name
+                sAvailable(element) = lbxVars.Items(lbxVars.Items.Count - 1)
             End If
         Next
         CloseFGDBTable(pWSF, pWS, pTable)
@@ -209,9 +210,8 @@ NoLayerProperties:
         RemoveLastPhrase(sTemp, "\")
         CheckForExisting = False
         For i = 0 To lbxSelected.Items.Count - 1
-            ' Match is by substring, not equality: any selected entry containing the trimmed text
-            ' counts as already present.
-            If lbxSelected.Items(i).ToString.Contains(sTemp.Trim) Then
+            ' Any selected entry whose middle piece is this stub counts as already present.
+            If lbxSelected.Items(i).ToString.Contains(" \ " & sTemp.Trim & " \ ") Then
                 CheckForExisting = True
                 Exit For
             End If
@@ -466,7 +466,7 @@ NoLayerProperties:
 
         ' The current user's InstallDir is tried first, then the machine-wide one; only the
         ' latter's folder is not checked before the file test below.
-        Dim sInstallDir As String = RK.GetValue("InstallDir", "")
+        Dim sInstallDir As String = If(RK Is Nothing, "", RK.GetValue("InstallDir", ""))
         If sInstallDir.Length = 0 Or Not Directory_Exists(sInstallDir) Then
             RK = Registry.LocalMachine.OpenSubKey("SOFTWARE\ESRI\BusinessAnalyst\GlobalProperties")
             sInstallDir = RK.GetValue("InstallDir", "")

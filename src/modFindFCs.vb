@@ -7,7 +7,7 @@ Module modFindFCs
       ''' <summary>
       ''' Returns the full paths of the datasets in a file geodatabase, joined by ";" with no
       ''' trailing separator, or an empty string if none are kept. If the first dataset's name ends
-      ''' with "DemographicData" or "Blocks", the listing is taken from sFGDB\DemographicData
+      ''' with "DemographicData" or "Blocks", the listing is taken once from sFGDB\DemographicData
       ''' instead.
       ''' </summary>
       Public Function FindAllFeatureClasses(ByVal sFGDB As String, ByVal bIncludeGens As Boolean) As String
@@ -49,7 +49,7 @@ FirstTime:
 
         pDSN = pENumDSN.Next
 
-        If pDSN.Name.EndsWith("DemographicData") Or pDSN.Name.EndsWith("Blocks") Then
+        If Not pDSN Is Nothing AndAlso Not sTemp.EndsWith("\DemographicData") AndAlso (pDSN.Name.EndsWith("DemographicData") Or pDSN.Name.EndsWith("Blocks")) Then
             pFiles = Nothing
             pWksF = Nothing
 

@@ -47,6 +47,7 @@ Module modMiscStuff
 
         reg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\ESRI\ArcGIS")
         Dim sSub As String = CStr(reg.GetValue("RealVersion", ""))
+        reg.Close()
         sSub = sSub.Substring(0, sSub.LastIndexOf("."))
         Return CStr(sSub)
     End Function
@@ -160,10 +161,10 @@ Module modMiscStuff
         Return str & "\"
     End Function
     ''' <summary>
-    ''' Copies only when sDest already exists and bOverwrite is True.
+    ''' Copies unless sDest already exists and bOverwrite is False.
     ''' </summary>
     Public Sub Copy_File(ByVal sSource As String, ByVal sDest As String, Optional ByVal bOverwrite As Boolean = True)
-        If File_Exists(sDest) And bOverwrite Then
+        If Not File_Exists(sDest) Or bOverwrite Then
             Try
                 My.Computer.FileSystem.CopyFile(sSource, sDest, bOverwrite)
             Catch ex As Exception

@@ -5,8 +5,18 @@ Public Class ChoosingTests
     ' (at the top or in DemographicData) and without 2019_MAPPING_CEX, by bare name.
     <Fact>
     Public Sub ChoosingDataSetListsBlockGroupGeodatabases()
-        Choose()
-        Assert.Equal({"Census_Tables_2020", "Plain_Data_2020", "Spending_Facts_2020"}, pForm.cbxGDB.Items.Cast(Of String).OrderBy(Function(s) s))
+        Using pKey As RegistryKey = Registry.CurrentUser.OpenSubKey(sKey, True)
+            pKey.DeleteValue("DemographyDataDir1")
+            Choose()
+            Assert.Equal({"Census_Tables_2020", "Plain_Data_2020", "Spending_Facts_2020"}, pForm.cbxGDB.Items.Cast(Of String).OrderBy(Function(s) s))
+            ' No value names a "Demographic Data" folder: no geodatabase is listed.
+            pKey.DeleteValue("DemographyDataDir2")
+            pKey.DeleteValue("DemographyDataDir3")
+            pKey.SetValue("DemographyDataDir9", Path.Combine(sRoot, "Retail Data"))
+            pForm.cbxDataset.Items.Add("TestData_2020")
+            pForm.cbxDataset.SelectedIndex = 1
+            Assert.Empty(pForm.cbxGDB.Items)
+        End Using
     End Sub
 
     <Fact>
@@ -114,7 +124,7 @@ Public Class ChoosingTests
         Assert.False(pForm.btnCreate.Enabled)
     End Sub
 
-    ' The current user's InstallDir, else the machine's when the user's folder is missing.
+    ' The current user's InstallDir, else the machine's when the user's folder or key is missing.
     <Fact>
     Public Sub HelpSaysWhenHelpFileIsMissing()
         Const sKey As String = "SOFTWARE\ESRI\BusinessAnalyst\GlobalProperties"
@@ -128,6 +138,8 @@ Public Class ChoosingTests
 
             Registry.CurrentUser.CreateSubKey(sKey).SetValue("InstallDir", Path.Combine(sRoot, "Gone"))
             Registry.LocalMachine.CreateSubKey(sKey).SetValue("InstallDir", sMachineDir)
+            Assert.Equal({"File not found: Could not locate help file: " & sMachineDir & "\help\Business_analyst.chm"}, Answering(Sub() Press(pForm.btnHelp)))
+            Registry.CurrentUser.DeleteSubKeyTree(sKey)
             Assert.Equal({"File not found: Could not locate help file: " & sMachineDir & "\help\Business_analyst.chm"}, Answering(Sub() Press(pForm.btnHelp)))
         Finally
             Registry.CurrentUser.DeleteSubKeyTree(sKey, False)

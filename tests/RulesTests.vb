@@ -16,6 +16,24 @@ Public Class RulesTests
         Assert.Equal(sGDB & "\BlockGroups_bg;" & sGDB & "\States_gen;" & sGDB & "\Zips", BulkDE.modFindFCs.FindAllFeatureClasses(sGDB & "\", True))
     End Sub
 
+    ' No dataset lists nothing; a DemographicData feature dataset first is listed within, once, even
+    ' when its own first entry ends with "Blocks".
+    <Fact>
+    Public Sub FindAllFeatureClassesOnEmptyGeodatabaseAndInDemographicData()
+        Directory.CreateDirectory(sGDB)
+        Assert.Equal("", BulkDE.modFindFCs.FindAllFeatureClasses(sGDB, False))
+        WriteTable(Path.Combine(sGDB, "DemographicData", "Area_Blocks"), "OBJECTID|OBJECTID|OID|4")
+        WriteTable(Path.Combine(sGDB, "DemographicData", "BlockGroups_bg"), "OBJECTID|OBJECTID|OID|4")
+        Assert.Equal(sGDB & "\DemographicData\BlockGroups_bg", BulkDE.modFindFCs.FindAllFeatureClasses(sGDB, False))
+    End Sub
+
+    <Fact>
+    Public Sub CopyFileCopiesToPathNotYetThere()
+        WriteTable(Path.Combine(sGDB, "a"), "x")
+        BulkDE.modMiscStuff.Copy_File(Path.Combine(sGDB, "a"), Path.Combine(sGDB, "b"))
+        Assert.Equal({"x"}, File.ReadAllLines(Path.Combine(sGDB, "b")))
+    End Sub
+
     <Fact>
     Public Sub OpenFGDBTableFailsOnMissingTableUnlessAskedNotToThrow()
         Directory.CreateDirectory(sGDB)
