@@ -325,7 +325,7 @@ NoLayerProperties:
         EnableCreateButton(sender)
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRem1.Click
+    Private Sub btnRem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRem1.Click
         RemoveItems(sender)
     End Sub
 
@@ -372,7 +372,7 @@ NoLayerProperties:
         End If
     End Sub
 
-    Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTop.Click
+    Private Sub btnTop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTop.Click
         If lbxSelected.SelectedItems.Count = 0 Then Exit Sub
 
         'Copy all selected items and remove them
