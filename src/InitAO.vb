@@ -17,7 +17,7 @@ Module InitAO
 				Throw New System.Exception("InitializeArcObjects: RuntimeManager.Bind failed.")
 			End If
 		Catch ex As System.Exception
-			Throw New System.Exception("InitializeArcObjects: RuntimeManager.Bind failed.  " + ex.Message.ToString)
+			Throw New System.Exception("InitializeArcObjects: RuntimeManager.Bind failed.  " + ex.Message)
 		End Try
 
 		Try

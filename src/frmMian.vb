@@ -224,7 +224,7 @@ NoLayerProperties:
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         FolderDlg.SelectedPath = tbGDBFolder.Text
-        If CInt(FolderDlg.ShowDialog) <> 0 Then
+        If FolderDlg.ShowDialog <> DialogResult.None Then
             tbGDBFolder.Text = FolderDlg.SelectedPath
         End If
         EnableCreateButton(sender)
@@ -330,8 +330,7 @@ NoLayerProperties:
     End Sub
 
     Private Sub tbSearch_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbSearch.TextChanged
-        ' A nonzero length converts to True, so Clear is enabled only while there is search text.
-        btnClear.Enabled = tbSearch.Text.Length
+        btnClear.Enabled = tbSearch.Text.Length > 0
         ' With no GDB chosen and nothing listed, the text is cleared, which raises this handler
         ' again with empty text.
         If lbxVars.Items.Count = 0 And cbxGDB.Text.Length = 0 Then
@@ -460,8 +459,6 @@ NoLayerProperties:
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        Dim h As HelpNavigator = Nothing
-
         RK = Registry.CurrentUser.OpenSubKey("SOFTWARE\ESRI\BusinessAnalyst\GlobalProperties")
 
         ' The current user's InstallDir is tried first, then the machine-wide one; only the

@@ -82,8 +82,8 @@ FirstTime:
             pDSN = pENumDSN.Next
         Loop
 
-        If sFiles.ToString.Length > 0 Then
-            sFiles = sFiles.ToString.Substring(0, sFiles.ToString.Length - 1)
+        If sFiles.Length > 0 Then
+            sFiles = sFiles.Substring(0, sFiles.Length - 1)
         End If
 
         pWksF = Nothing

@@ -25,12 +25,11 @@ Module modMiscStuff
     ''' </summary>
     Public Function GetFilesInFolder(ByVal sFolder As String, Optional ByVal sFilter As String = "*.*", Optional ByVal bSearchSubs As Boolean = False) As String
         Dim sFiles As String
-        Dim [iN] As Integer
+        Dim eSearch As Microsoft.VisualBasic.FileIO.SearchOption
         sFiles = ""
 
-        ' The search option is held as an Integer and converted back to the enum by GetFiles.
-        If bSearchSubs Then [iN] = Microsoft.VisualBasic.FileIO.SearchOption.SearchAllSubDirectories Else [iN] = Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly
-        For Each sNextFile As String In My.Computer.FileSystem.GetFiles(sFolder, [iN], sFilter)
+        If bSearchSubs Then eSearch = Microsoft.VisualBasic.FileIO.SearchOption.SearchAllSubDirectories Else eSearch = Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly
+        For Each sNextFile As String In My.Computer.FileSystem.GetFiles(sFolder, eSearch, sFilter)
             sFiles = sFiles & sNextFile & ","
         Next
         ' remove trailing comma
@@ -49,7 +48,7 @@ Module modMiscStuff
         Dim sSub As String = CStr(reg.GetValue("RealVersion", ""))
         reg.Close()
         sSub = sSub.Substring(0, sSub.LastIndexOf("."))
-        Return CStr(sSub)
+        Return sSub
     End Function
     Public Sub Delay(ByVal dblSecs As Double)
         'The Delay sub uses the system timer to idle processing for
@@ -58,15 +57,10 @@ Module modMiscStuff
         'assume, however, that the user is not sitting there *waiting*,
         'so we'll call DoEvents to allow any other pending actions to
         'take place.
-        Dim dblWaitTil As Date
-        Dim tmp As Date = Now
-        tmp.AddSeconds(1 / 86400.0#)
-        tmp = Now
-        tmp = tmp.AddSeconds(1 / 86400.0)
-        dblWaitTil = tmp.AddSeconds(dblSecs)
+        Dim dtWaitTil As Date = Now.AddSeconds(1 / 86400.0).AddSeconds(dblSecs)
         ' DoEvents lets other event handlers, including this one, run while the wait is in
         ' progress.
-        Do Until Now > dblWaitTil
+        Do Until Now > dtWaitTil
             Do_Events()
         Loop
     End Sub

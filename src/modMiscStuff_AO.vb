@@ -62,7 +62,7 @@ Module modMiscStuff_AO
         Try
             gp.CreateTable_management(sFGDB, sTable)
         Catch ex As Exception
-            Throw New Exception(ex.Message.ToString + vbCrLf + vbCrLf + "CreateTable Error Message: " + gp.GetMessages())
+            Throw New Exception(ex.Message + vbCrLf + vbCrLf + "CreateTable Error Message: " + gp.GetMessages())
         End Try
     End Sub
 
@@ -70,7 +70,7 @@ Module modMiscStuff_AO
         Dim nLength As Integer = 0
         ' A length is passed only for TEXT fields; other types get 0.
         If sFieldType.ToUpper = "TEXT" Then nLength = nFieldLength_TextOnly
-        Dim sFieldAlias As String = sFC
+        Dim sFieldAlias As String
 
         If sAlias.Length = 0 Then
             sFieldAlias = sField
@@ -82,7 +82,7 @@ Module modMiscStuff_AO
             ' CreateFGDB clears it when it finishes.
             gp.addfield(sFC, sField, sFieldType, 0, 0, nLength, sFieldAlias, sIsNullable, sRequired)
         Catch ex As Exception
-            Throw New Exception(ex.Message.ToString + vbCrLf + vbCrLf + "AddField Error Message: " + gp.GetMessages())
+            Throw New Exception(ex.Message + vbCrLf + vbCrLf + "AddField Error Message: " + gp.GetMessages())
         End Try
     End Sub
 
@@ -94,7 +94,7 @@ Module modMiscStuff_AO
         Try
             gp.CreateFileGDB(System.IO.Path.GetDirectoryName(sFGDB), modMiscStuff.Get_FileName(sFGDB))
         Catch ex As Exception
-            Throw New Exception(ex.Message.ToString + vbCrLf + vbCrLf + "CreateFGDB Error Message " + gp.GetMessages())
+            Throw New Exception(ex.Message + vbCrLf + vbCrLf + "CreateFGDB Error Message " + gp.GetMessages())
         End Try
         gp = Nothing
         GC.Collect()
@@ -119,7 +119,7 @@ Module modMiscStuff_AO
         Catch ex As Exception
             ' False is returned only when bThrowEx is False; otherwise the failure is rethrown.
             bOpen = False
-            If bThrowEx = True Then Throw New Exception("OpenFGDBTable.OpenFromFile failed." & vbNewLine & vbNewLine & ex.Message.ToString)
+            If bThrowEx = True Then Throw New Exception("OpenFGDBTable.OpenFromFile failed." & vbNewLine & vbNewLine & ex.Message)
         End Try
 
         Return bOpen
@@ -132,7 +132,7 @@ Module modMiscStuff_AO
             If Marshal.IsComObject(pWSF) Then Marshal.ReleaseComObject(pWSF)
             If Marshal.IsComObject(pWS) Then Marshal.ReleaseComObject(pWS)
         Catch ex As Exception
-            Throw New Exception("CloseFGDBTable.Marshaling Failed" & vbNewLine & vbNewLine & ex.Message.ToString)
+            Throw New Exception("CloseFGDBTable.Marshaling Failed" & vbNewLine & vbNewLine & ex.Message)
         End Try
         pST = Nothing
         pWSF = Nothing
